@@ -53,6 +53,7 @@ Namespace Telerik.Web.UI
     ''' the next items, and each item shown is a button whose click raises SelectedIndexChanged and
     ''' puts the item's text into the box. Typed text posts back as Text.
     ''' </summary>
+    <ValidationProperty("Text")>
     Public Class RadComboBox
         Inherits WebControl
         Implements IPostBackDataHandler

@@ -46,8 +46,16 @@ Namespace Polst.BusinessLogic
 
         Public Function Table(sql As String, ParamArray args As Object()) As DataTable
             Using cn = Open(), cmd = Command(cn, sql, args), reader = cmd.ExecuteReader()
+                ' Filled by hand: DataTable.Load would also take the reader's key and null constraints.
                 Dim result As New DataTable
-                result.Load(reader)
+                For i As Integer = 0 To reader.FieldCount - 1
+                    result.Columns.Add(reader.GetName(i), reader.GetFieldType(i))
+                Next
+                While reader.Read()
+                    Dim values(reader.FieldCount - 1) As Object
+                    reader.GetValues(values)
+                    result.Rows.Add(values)
+                End While
                 Return result
             End Using
         End Function
