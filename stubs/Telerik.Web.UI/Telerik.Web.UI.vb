@@ -51,20 +51,19 @@ Namespace Telerik.Web.UI
     ''' <summary>
     ''' A text box with a Find button: Find raises ItemsRequested for the typed text, More asks for
     ''' the next items, and each item shown is a button whose click raises SelectedIndexChanged and
-    ''' puts the item's text into the box. Typed text posts back as Text.
+    ''' puts the item's text into the box. The buttons post back with this box as the event target
+    ''' and "find", "more" or "pick:" and the item's index as the argument. Typed text posts back as Text.
     ''' </summary>
     <ValidationProperty("Text")>
     Public Class RadComboBox
         Inherits WebControl
-        Implements IPostBackDataHandler
+        Implements IPostBackDataHandler, IPostBackEventHandler
 
         Public Event ItemsRequested(o As Object, e As RadComboBoxItemsRequestedEventArgs)
         Public Event SelectedIndexChanged(o As Object, e As RadComboBoxSelectedIndexChangedEventArgs)
 
         Public ReadOnly Property Items As New List(Of RadComboBoxItem)
         Private _message As String
-        Private _action As String
-        Private _pick As Integer = -1
 
         Public Property Text As String
             Get
@@ -92,19 +91,19 @@ Namespace Telerik.Web.UI
 
         Public Function LoadPostData(postDataKey As String, postCollection As NameValueCollection) As Boolean Implements IPostBackDataHandler.LoadPostData
             Text = postCollection(postDataKey)
-            If postCollection(UniqueID & "$find") IsNot Nothing Then _action = "find"
-            If postCollection(UniqueID & "$more") IsNot Nothing Then _action = "more"
-            If postCollection(UniqueID & "$pick") IsNot Nothing Then _pick = Integer.Parse(postCollection(UniqueID & "$pick"))
-            Return _action IsNot Nothing OrElse _pick >= 0
+            Return False
         End Function
 
         Public Sub RaisePostDataChangedEvent() Implements IPostBackDataHandler.RaisePostDataChangedEvent
-            If _pick >= 0 AndAlso _pick < Items.Count Then
-                Dim item = Items(_pick)
+        End Sub
+
+        Public Sub RaisePostBackEvent(eventArgument As String) Implements IPostBackEventHandler.RaisePostBackEvent
+            If eventArgument.StartsWith("pick:") Then
+                Dim item = Items(Integer.Parse(eventArgument.Substring(5)))
                 Text = item.Text
                 RaiseEvent SelectedIndexChanged(Me, New RadComboBoxSelectedIndexChangedEventArgs With {.Text = item.Text, .Value = item.Value})
-            ElseIf _action IsNot Nothing Then
-                Dim shown = If(_action = "more", Items.ToList(), New List(Of RadComboBoxItem))
+            Else
+                Dim shown = If(eventArgument = "more", Items.ToList(), New List(Of RadComboBoxItem))
                 Dim args As New RadComboBoxItemsRequestedEventArgs With {.Text = Text, .NumberOfItems = shown.Count}
                 RaiseEvent ItemsRequested(Me, args)
                 Items.InsertRange(0, shown)
@@ -112,16 +111,20 @@ Namespace Telerik.Web.UI
             End If
         End Sub
 
+        Private Sub RenderButton(writer As HtmlTextWriter, text As String, argument As String)
+            writer.Write("<input type=""button"" value=""{0}"" onclick=""{1}""{2} />", HttpUtility.HtmlAttributeEncode(text),
+                         HttpUtility.HtmlAttributeEncode(Page.ClientScript.GetPostBackEventReference(Me, argument, True)),
+                         If(Enabled, "", " disabled=""disabled"""))
+        End Sub
+
         Protected Overrides Sub Render(writer As HtmlTextWriter)
-            Dim off = If(Enabled, "", " disabled=""disabled""")
-            writer.Write("<span id=""{0}""><input type=""text"" name=""{1}"" value=""{2}""{3} />",
-                         ClientID, UniqueID, HttpUtility.HtmlAttributeEncode(Text), off)
-            writer.Write("<input type=""submit"" name=""{0}$find"" value=""Find""{1} />", UniqueID, off)
+            writer.Write("<span id=""{0}""><input type=""text"" name=""{1}"" value=""{2}""{3} />", ClientID, UniqueID,
+                         HttpUtility.HtmlAttributeEncode(Text), If(Enabled, "", " disabled=""disabled"""))
+            RenderButton(writer, "Find", "find")
             For i As Integer = 0 To Items.Count - 1
-                writer.Write("<button type=""submit"" name=""{0}$pick"" value=""{1}""{2}>{3}</button>",
-                             UniqueID, i, off, HttpUtility.HtmlEncode(Items(i).Text))
+                RenderButton(writer, Items(i).Text, "pick:" & i)
             Next
-            If Items.Count > 0 Then writer.Write("<input type=""submit"" name=""{0}$more"" value=""More""{1} />", UniqueID, off)
+            If Items.Count > 0 Then RenderButton(writer, "More", "more")
             If _message IsNot Nothing Then writer.Write(" <span>{0}</span>", _message)
             writer.Write("</span>")
         End Sub
