@@ -23,7 +23,7 @@ Partial Class Apps_Forms_ArchiveRegistrant
 
     Private Sub LoadFormData()
         lblRegistryID.Text = _objP.RegistryId
-        lblName.Text = _objP.LastName & ", " & _objP.FirstName & _objP.MiddleName
+        lblName.Text = _objP.LastName & ", " & _objP.FirstName & " " & _objP.MiddleName
 
         Dim objParticipantProvider As New ParticipantProvider()
         rblArchiveReason.DataSource = objParticipantProvider.GetParticipantArchiveReasonList()

@@ -185,6 +185,8 @@ Partial Class Apps_Forms_POLSTForm
                     lnkScannedForm.Enabled = True
                     lnkScannedForm.NavigateUrl = "~/apps/ViewDocument.aspx?item=" & objPF.ScannedForm.ScannedFormId.ToString
                 Else
+                    ' The hidden dropdown still posts its choice on save, so it keeps the form's own file.
+                    ddlScannedForm.Items.Insert(0, New ListItem(objPF.ScannedForm.FileName, objPF.ScannedForm.ScannedFormId.ToString) With {.Selected = True})
                     pnlddlScannedForm.Visible = False
                     pnlLnkScannedForm.Visible = True
                     lnkScannedForm2.Text = objPF.ScannedForm.FileName

@@ -47,6 +47,19 @@ Public Class PolstFormTests
     End Sub
 
     <Fact>
+    Public Sub EditingANotActiveFormKeepsItsScannedForm()
+        Dim browser As New Browser(_site)
+        Dim id = NewRegistrant(browser, UniqueName())
+        Dim formId = SavedFormId(SaveNewForm(browser, id))
+        Dim scanned = _site.Scalar("SELECT ScannedFormId FROM PolstForms WHERE PolstFormId = @p0", formId)
+        _site.Scalar("UPDATE PolstForms SET FormStatus = 3 WHERE PolstFormId = @p0", formId)
+        AddScannedForm(_site)
+        Dim edit = browser.Get(String.Format("/Apps/Forms/PolstForm.aspx?edit=true&rfid={0}&pid={1}", formId, id))
+        Assert.NotNull(edit.Post({"btnSubmit", "Save"}).Location)
+        Assert.Equal(scanned, _site.Scalar("SELECT ScannedFormId FROM PolstForms WHERE PolstFormId = @p0", formId))
+    End Sub
+
+    <Fact>
     Public Sub LookupsFindAndFillPcpSignerAndSender()
         Dim browser As New Browser(_site)
         Dim page = browser.Get("/Apps/Forms/PolstForm.aspx?pid=" & NewRegistrant(browser, UniqueName()))
