@@ -82,7 +82,7 @@ Public Class FormViewTests
         Assert.Contains("Requested by Registrant", page.Html)
 
         Assert.Equal("A note is required for this reason.", page.Post({"rblArchiveReason", "3", "btnSubmit", "Archive"}).Text("lblMessage"))
-        Assert.Contains("at most 500 characters", page.Post({"rblArchiveReason", "3", "txtNote", New String("x"c, 501), "btnSubmit", "Archive"}).Html)
+        Assert.Equal("The note may hold at most 500 characters", page.Post({"rblArchiveReason", "3", "txtNote", New String("x"c, 501), "btnSubmit", "Archive"}).Text("tlvNote"))
         Assert.Equal(DBNull.Value, _site.Scalar("SELECT ArchivedReasonID FROM Participants WHERE ParticipantID = @p0", id))
 
         Dim archived = page.Post({"rblArchiveReason", "3", "txtNote", " asked by phone ", "btnSubmit", "Archive"})

@@ -101,7 +101,7 @@ Public Class PolstFormTests
         Dim id = NewRegistrant(browser, UniqueName())
         Dim page = SaveNewForm(browser, id, field, value, "rblMedIntervention", "1")
         Assert.Null(page.Location)
-        Assert.Contains(message, page.Html)
+        Assert.Contains(message, page.Text("lblMessage") & page.Text("ValidationSummary1"))
         Assert.Equal(0L, _site.Scalar("SELECT count(*) FROM PolstForms WHERE ParticipantId = @p0", id))
     End Sub
 
