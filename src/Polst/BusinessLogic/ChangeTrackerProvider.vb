@@ -9,10 +9,8 @@ Namespace Polst.BusinessLogic
             Updated
         End Enum
 
-        Private ReadOnly _changeType As ChangeType
-
+        ''' <summary>Only updates are tracked, so the change type needs no keeping.</summary>
         Public Sub New(changeType As ChangeType)
-            _changeType = changeType
         End Sub
 
         ''' <summary>

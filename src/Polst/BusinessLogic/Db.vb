@@ -7,24 +7,28 @@ Namespace Polst.BusinessLogic
     ''' <summary>
     ''' SQLite access for the providers. Values always go in as parameters: @p0, @p1, ... in the
     ''' order given, or @Name for each entry of a single Dictionary argument. A database that holds
-    ''' no table yet is first made from App_Data/Polst.sql.
+    ''' no table yet when the application first opens it is made from App_Data/Polst.sql.
     ''' </summary>
     Friend Module Db
 
         Private ReadOnly _createLock As New Object
+        Private _checked As Boolean
 
         Private Function Open() As SqliteConnection
             Dim cn As New SqliteConnection(ConfigurationManager.ConnectionStrings("Polst").ConnectionString)
             cn.Open()
-            SyncLock _createLock
-                Using cmd = cn.CreateCommand()
-                    cmd.CommandText = "SELECT count(*) FROM sqlite_master"
-                    If CLng(cmd.ExecuteScalar()) = 0 Then
-                        cmd.CommandText = IO.File.ReadAllText(HostingEnvironment.MapPath("~/App_Data/Polst.sql"))
-                        cmd.ExecuteNonQuery()
-                    End If
-                End Using
-            End SyncLock
+            If Not _checked Then
+                SyncLock _createLock
+                    Using cmd = cn.CreateCommand()
+                        cmd.CommandText = "SELECT count(*) FROM sqlite_master"
+                        If CLng(cmd.ExecuteScalar()) = 0 Then
+                            cmd.CommandText = IO.File.ReadAllText(HostingEnvironment.MapPath("~/App_Data/Polst.sql"))
+                            cmd.ExecuteNonQuery()
+                        End If
+                    End Using
+                    _checked = True
+                End SyncLock
+            End If
             Return cn
         End Function
 

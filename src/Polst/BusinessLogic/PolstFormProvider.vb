@@ -141,7 +141,7 @@ Namespace Polst.BusinessLogic
             Dim forms As New List(Of POLSTForm)
             For Each row As DataRow In rows.Rows
                 Dim form = Db.Map(Of POLSTForm)(row)
-                If Not IsDBNull(row("ScannedFormId")) Then form.ScannedForm = New ScannedForm With {.ScannedFormId = CInt(row("ScannedFormId")), .FileName = CStr(row("FileName"))}
+                If Not IsDBNull(row("ScannedFormId")) Then form.ScannedForm = Db.Map(Of ScannedForm)(row)
                 form.Sender = New PolstFormSender With {
                     .Name = Text(row("SenderName")), .Address1 = Text(row("SenderAddress1")), .Address2 = Text(row("SenderAddress2")),
                     .City = Text(row("SenderCity")), .StateID = Text(row("SenderStateID")), .Zip = Text(row("SenderZip")),
