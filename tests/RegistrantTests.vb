@@ -93,7 +93,7 @@ Public Class RegistrantTests
     End Sub
 
     <Fact>
-    Public Sub ErrorOnAPageIsShownAndMailed()
+    Public Sub ErrorOnAPageIsShownAndMailedOnce()
         Dim browser As New Browser(_site)
         Dim id = NewRegistrant(browser, UniqueName())
         Dim registryId = CStr(_site.Scalar("SELECT RegistryId FROM Participants WHERE ParticipantID = @p0", id))
@@ -101,6 +101,12 @@ Public Class RegistrantTests
         Dim shown = page.Text("lblMessage")
         Assert.StartsWith("Error: ", shown)
         Assert.Contains(_site.Mails(), Function(mail) mail.Contains("Subject: " & shown) AndAlso mail.Contains("at Apps_Forms_NewRegistrant.btnSubmitLower_Click"))
+
+        Dim fromLoad = Function() _site.Mails().Count(Function(mail) mail.Contains("at Apps_Forms_POLSTForm.Page_Load"))
+        Dim before = fromLoad()
+        Dim loading = browser.Get("/Apps/Forms/PolstForm.aspx?edit=true&rfid=abc&pid=" & id)
+        Assert.Equal("Error: Input string was not in a correct format.", loading.Text("lblMessage"))
+        Assert.Equal(before + 1, fromLoad())
     End Sub
 
 End Class

@@ -1,4 +1,4 @@
-<%@ Page Language="C#" Inherits="Apps_Forms_ArchiveRegistrant" %>
+<%@ Page Language="C#" AutoEventWireup="false" Inherits="Apps_Forms_ArchiveRegistrant" %>
 <!DOCTYPE html>
 <html>
 <head id="Head1" runat="server"><title>Archive Registrant</title></head>

@@ -1,4 +1,4 @@
-<%@ Page Language="C#" MasterPageFile="~/Apps/Site.master" Inherits="Apps_Forms_MatchingRegistrants" Title="Possible Duplicates" %>
+<%@ Page Language="C#" AutoEventWireup="false" MasterPageFile="~/Apps/Site.master" Inherits="Apps_Forms_MatchingRegistrants" Title="Possible Duplicates" %>
 <asp:Content ContentPlaceHolderID="contentplaceholder1" runat="server">
 <script type="text/javascript">
     function EditRegistrant(id) { window.open('EditRegistrant.aspx?pid=' + id, 'rwEditRegistrant'); }

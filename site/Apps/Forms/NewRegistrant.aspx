@@ -1,4 +1,4 @@
-<%@ Page Language="C#" MasterPageFile="~/Apps/Site.master" Inherits="Apps_Forms_NewRegistrant" Title="New Registrant" %>
+<%@ Page Language="C#" AutoEventWireup="false" MasterPageFile="~/Apps/Site.master" Inherits="Apps_Forms_NewRegistrant" Title="New Registrant" %>
 <asp:Content ContentPlaceHolderID="contentplaceholder1" runat="server">
 <asp:UpdatePanel ID="upd1" runat="server"><ContentTemplate>
 <asp:Panel ID="pnlForm" runat="server">

@@ -1,4 +1,4 @@
-<%@ Page Language="C#" MasterPageFile="~/Apps/Site.master" Inherits="Apps_Forms_POLSTForm" Title="POLST Form" %>
+<%@ Page Language="C#" AutoEventWireup="false" MasterPageFile="~/Apps/Site.master" Inherits="Apps_Forms_POLSTForm" Title="POLST Form" %>
 <%@ Register Src="~/Apps/Controls/ParticipantDemographics.ascx" TagPrefix="uc" TagName="ParticipantDemographics" %>
 <asp:Content ContentPlaceHolderID="contentplaceholder1" runat="server">
 <asp:UpdatePanel ID="upd1" runat="server"><ContentTemplate>
