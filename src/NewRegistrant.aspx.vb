@@ -103,13 +103,13 @@ Public Class Apps_Forms_NewRegistrant
                         'Check for date conflict 
                         Dim formDate As Date = Date.Parse(txtDateSigned.TextWithLiterals)
                         ' Any existing form, whatever its status, blocks the new one if it was
-                        ' signed on or before the entered date. Only the first match is linked.
-                        ' With forms signed 3/1 and 5/1, entering 3/1 or 6/1 is refused; only a
-                        ' date before 3/1 passes.
-                        Dim possibleDateConflict = participant.POLSTForms.FirstOrDefault(Function(p) p.SigningPhysDate <= formDate)
+                        ' signed on or after the entered date. Only the first match is linked.
+                        ' With forms signed 3/1 and 5/1, entering 2/1 or 5/1 is refused; only a
+                        ' date after 5/1 passes.
+                        Dim possibleDateConflict = participant.POLSTForms.FirstOrDefault(Function(p) p.SigningPhysDate >= formDate)
 
                         If Not IsNothing(possibleDateConflict) Then
-                            lblMessageLower.Text = String.Format("This registrant has a Form with a Signed Date less than or equal to the one entered. <a href='PolstFormView.aspx?rfid={0}'>Click here</a> to view the Form.", possibleDateConflict.PolstFormId)
+                            lblMessageLower.Text = String.Format("This registrant has a Form with a Signed Date greater than or equal to the one entered. <a href='PolstFormView.aspx?rfid={0}'>Click here</a> to view the Form.", possibleDateConflict.PolstFormId)
                             lblMessageLower.Visible = True
                             Exit Sub
                         End If

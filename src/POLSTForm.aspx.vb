@@ -88,8 +88,9 @@ Partial Class Apps_Forms_POLSTForm
                 objPFProvider.ConfigurePolstFormCancelButton(btnCancel, Request, Me.CurrentPFID, _objP)
 
                 Dim objPF As New POLSTForm
-                For Each objPF In _objP.POLSTForms
-                    If objPF.PolstFormId = Me.CurrentPFID Then
+                For Each pf As POLSTForm In _objP.POLSTForms
+                    If pf.PolstFormId = Me.CurrentPFID Then
+                        objPF = pf
                         Exit For
                     End If
                 Next
@@ -396,10 +397,9 @@ Partial Class Apps_Forms_POLSTForm
             ddlSignedRelationship.DataValueField = "Id"
 
             Dim objHCPProv As New HCPTitleProvider
-            ' Active titles are listed, plus the form's saved title so it can still be shown. When
-            ' the form has no title id, the first test passes every title.
+            ' Active titles are listed, plus the form's saved title so it can still be shown.
             Dim objHCPTitles = From titles As HCPTitle In objHCPProv.GetHCPTitles _
-                Where (IsNothing(objPF.HCPFillerTitleId) OrElse titles.Id = CType(objPF.HCPFillerTitleId, Integer)) OrElse titles.Active = True
+                Where (Not IsNothing(objPF.HCPFillerTitleId) AndAlso titles.Id = CType(objPF.HCPFillerTitleId, Integer)) OrElse titles.Active = True
 
             ddlHCPTitle.DataSource = objHCPTitles
             ddlHCPTitle.DataTextField = "Name"
@@ -609,10 +609,10 @@ Partial Class Apps_Forms_POLSTForm
 
                 ' update
                 objPF.AANAdditionOrders = IIf(txtAANutritionAO.Text.Trim.Length <> 0, txtAANutritionAO.Text.Trim, String.Empty)
-                objPF.AANId = IIf(rblAANutrition.SelectedIndex <> -1, Integer.Parse(rblAANutrition.SelectedValue), -1)
+                objPF.AANId = If(rblAANutrition.SelectedIndex <> -1, Integer.Parse(rblAANutrition.SelectedValue), -1)
                 objPF.AdditionalInformation = IIf(txtAdditionalInformation.Text.Trim.Length <> 0, txtAdditionalInformation.Text.Trim, String.Empty)
                 objPF.AntibioticAdditionOrders = IIf(txtAntibioticsAO.Text.Trim.Length <> 0, txtAntibioticsAO.Text.Trim, String.Empty)
-                objPF.AntibioticId = IIf(rblAntibiotics.SelectedIndex <> -1, Integer.Parse(rblAntibiotics.SelectedValue), -1)
+                objPF.AntibioticId = If(rblAntibiotics.SelectedIndex <> -1, Integer.Parse(rblAntibiotics.SelectedValue), -1)
                 objPF.CPRId = Integer.Parse(rblCPR.SelectedValue)
                 ' Every save, new or edited, leaves the form in Unmatched status.
                 objPF.FormStatus = POLSTForm.Registry_Form_Status.Unmatched
@@ -627,12 +627,12 @@ Partial Class Apps_Forms_POLSTForm
                     objPF.ModifiedDate = objPF.CreatedDate
                 End If
 
-                objPF.FilledOutByHCP = IIf(rblHCPFiller.SelectedIndex <> -1, IIf(rblHCPFiller.SelectedValue = "0", False, True), -1)
-                objPF.FormIsSigned = IIf(rblFormSigned.SelectedIndex <> -1, IIf(rblFormSigned.SelectedValue = "0", False, True), -1)
-                objPF.PCPIsSignerId = CType(IIf(rblPCPIsSigner.SelectedIndex <> -1, Integer.Parse(rblPCPIsSigner.SelectedValue), -1), POLSTForm.PCPIsSigner)
+                objPF.FilledOutByHCP = IIf(rblHCPFiller.SelectedIndex <> -1, IIf(rblHCPFiller.SelectedValue = "0", False, True), False)
+                objPF.FormIsSigned = IIf(rblFormSigned.SelectedIndex <> -1, IIf(rblFormSigned.SelectedValue = "0", False, True), False)
+                objPF.PCPIsSignerId = CType(If(rblPCPIsSigner.SelectedIndex <> -1, Integer.Parse(rblPCPIsSigner.SelectedValue), -1), POLSTForm.PCPIsSigner)
                 objPF.HCPFillerTitleId = Integer.Parse(ddlHCPTitle.SelectedValue)
                 objPF.MedInterventionAdditionOrders = IIf(txtMedicalInterventionAO.Text.Trim.Length <> 0, txtMedicalInterventionAO.Text.Trim, String.Empty)
-                objPF.MedinterventionId = IIf(rblMedIntervention.SelectedIndex <> -1, Integer.Parse(rblMedIntervention.SelectedValue), -1)
+                objPF.MedinterventionId = If(rblMedIntervention.SelectedIndex <> -1, Integer.Parse(rblMedIntervention.SelectedValue), -1)
 
                 objPF.PCPFullName = IIf(rcbPCPName.Text.Trim.Length <> 0, rcbPCPName.Text.Trim, String.Empty)
 

@@ -41,6 +41,7 @@ Partial Class Apps_Forms_PolstFormView
                 'Does the user want to return to query screen?
                 If (Request.Params.Item("rid") IsNot Nothing) Then
                     Dim objSearchItem As Polst.Model.AdvancedSearchItem = SessionVars.LastAdvancedSearch
+                    Integer.TryParse(Request.Params.Item("rid"), _intRID)
 
                     lnkBack.NavigateUrl = objSearchItem.NavigateBackURL
                     lnkBack.Text = objSearchItem.BackButtonText
@@ -168,7 +169,7 @@ Partial Class Apps_Forms_PolstFormView
                 End If
 
                 'Set the Form Status
-                lblAdditionInformation.Text = _objPF.AdditionalInformation
+                lblAdditionInformation.Text = HttpUtility.HtmlEncode(_objPF.AdditionalInformation)
                 lblDateSigned.Text = _objPF.SigningPhysDate.ToShortDateString.Replace(" ", "")
                 If Not IsNothing(_objPF.SigningPhysLicenseExpireDate) Then
                     lblLicenseExpireDate.Text = CDate(_objPF.SigningPhysLicenseExpireDate).ToShortDateString.Replace(" ", "")
@@ -185,7 +186,7 @@ Partial Class Apps_Forms_PolstFormView
                         lblArchivedBy.Text = _objPF.ArchivedByName
                         lblArchivedDate.Text = _objPF.ArchivedDate.ToShortDateString
                         lblArchivedReason.Text = _objPF.ArchivedReason
-                        lblArchiveNotes.Text = _objPF.ArchivedReasonNote
+                        lblArchiveNotes.Text = HttpUtility.HtmlEncode(_objPF.ArchivedReasonNote)
 
                         btnActivate.Enabled = False
                         btnArchive.Enabled = False
@@ -224,7 +225,7 @@ Partial Class Apps_Forms_PolstFormView
                     trwPCPName.Visible = False
                 Else
                     trwPCPName.Visible = True
-                    lblPCPName.Text = _objPF.PCPFullName
+                    lblPCPName.Text = HttpUtility.HtmlEncode(_objPF.PCPFullName)
                 End If
 
                 Dim imgSelect As String = "<img src='../../images/rbSelected.gif' border=0 />"
@@ -251,7 +252,7 @@ Partial Class Apps_Forms_PolstFormView
 
                 sbHTML.Append("</table>")
                 divMedIntervention.InnerHtml = sbHTML.ToString
-                lblMedInterventionAO.Text = _objPF.MedInterventionAdditionOrders
+                lblMedInterventionAO.Text = HttpUtility.HtmlEncode(_objPF.MedInterventionAdditionOrders)
 
 
                 dt = pfp.GetCPRList
@@ -284,7 +285,7 @@ Partial Class Apps_Forms_PolstFormView
                 sbHTML.Append("</table>")
 
                 divAntibiotics.InnerHtml = sbHTML.ToString
-                lblAntibioticsAO.Text = _objPF.AntibioticAdditionOrders
+                lblAntibioticsAO.Text = HttpUtility.HtmlEncode(_objPF.AntibioticAdditionOrders)
 
                 dt = pfp.GetAANList
 
@@ -302,7 +303,7 @@ Partial Class Apps_Forms_PolstFormView
                 sbHTML.Append("</table>")
 
                 divAAN.InnerHtml = sbHTML.ToString
-                lblAANutritionAO.Text = _objPF.AANAdditionOrders
+                lblAANutritionAO.Text = HttpUtility.HtmlEncode(_objPF.AANAdditionOrders)
 
 
                 'Figure out which Radio buttons to display
@@ -333,7 +334,7 @@ Partial Class Apps_Forms_PolstFormView
                     'Figure out if the other radio should be selected
                     If _objPF.SignerRelationDesc <> String.Empty Then
                         'Text box with the note
-                        lblSignedRelationship.Text &= " (" & _objPF.SignerRelationDesc & ")"
+                        lblSignedRelationship.Text &= " (" & HttpUtility.HtmlEncode(_objPF.SignerRelationDesc) & ")"
                     End If
 
                     'Is the HCP filling ot the form
@@ -357,15 +358,15 @@ Partial Class Apps_Forms_PolstFormView
                 sbHTML.Append("</tr></table>")
                 tclPCPIsFormSigner.InnerHtml = sbHTML.ToString
 
-                lblPCPName.Text = _objPF.PCPFullName
+                lblPCPName.Text = HttpUtility.HtmlEncode(_objPF.PCPFullName)
 
                 lnkScannedForm.Text = _objPF.ScannedForm.FileName
                 lnkScannedForm.NavigateUrl = "~/apps/ViewDocument.aspx?item=" & _objPF.ScannedForm.ScannedFormId
 
 
                 lblSigningPhysCert.Text = _objPF.SigningPhysCert
-                lblSigningPhys.Text = _objPF.SigningPhysName
-                lblSigningPhysLicenses.Text = _objPF.SigningPhysLicenses
+                lblSigningPhys.Text = HttpUtility.HtmlEncode(_objPF.SigningPhysName)
+                lblSigningPhysLicenses.Text = HttpUtility.HtmlEncode(_objPF.SigningPhysLicenses)
 
                 If _objPF.SigningPhysVerified Then imgSignerVerified.ImageUrl = "~/images/cbChecked.gif"
 
@@ -422,15 +423,15 @@ Partial Class Apps_Forms_PolstFormView
                     imgNoSenderRequired.ImageUrl = strRadEmpty
                     imgNoSignerInfo.ImageUrl = strRadEmpty
 
-                    lblSenderName.Text = _objPF.Sender.Name
-                    lblAddress1.Text = _objPF.Sender.Address1
-                    lblAddress2.Text = _objPF.Sender.Address2
-                    lblCity.Text = _objPF.Sender.City
-                    lblState.Text = _objPF.Sender.StateID
-                    lblZip.Text = _objPF.Sender.Zip
-                    lblPhone.Text = _objPF.Sender.Phone
-                    lblExt.Text = _objPF.Sender.Ext
-                    lblFax.Text = _objPF.Sender.Fax
+                    lblSenderName.Text = HttpUtility.HtmlEncode(_objPF.Sender.Name)
+                    lblAddress1.Text = HttpUtility.HtmlEncode(_objPF.Sender.Address1)
+                    lblAddress2.Text = HttpUtility.HtmlEncode(_objPF.Sender.Address2)
+                    lblCity.Text = HttpUtility.HtmlEncode(_objPF.Sender.City)
+                    lblState.Text = HttpUtility.HtmlEncode(_objPF.Sender.StateID)
+                    lblZip.Text = HttpUtility.HtmlEncode(_objPF.Sender.Zip)
+                    lblPhone.Text = HttpUtility.HtmlEncode(_objPF.Sender.Phone)
+                    lblExt.Text = HttpUtility.HtmlEncode(_objPF.Sender.Ext)
+                    lblFax.Text = HttpUtility.HtmlEncode(_objPF.Sender.Fax)
                 End If
 
                 lblEnteredBy.Text = _objPF.CreatedBy.FirstName & " " & _objPF.CreatedBy.LastName & " on " & _objPF.CreatedDate

@@ -19,12 +19,13 @@ Public Class FormViewTests
         Dim browser As New Browser(_site)
         Dim id = NewRegistrant(browser, UniqueName())
         Dim older = NotActiveForm(browser, id)
-        Dim latest = SavedFormId(SaveNewForm(browser, id, "rblCPR", "1", "rblMedIntervention", "3"))
+        Dim latest = SavedFormId(SaveNewForm(browser, id, "rblCPR", "1", "rblMedIntervention", "3", "txtAdditionalInformation", "Call daughter if BP < 90"))
         Dim view = browser.Get(String.Format("/Apps/Forms/PolstFormView.aspx?rfid={0}&pid={1}", latest, id))
         Assert.Equal({"Unmatched", "Davis, Dana", "MD", "3/1/2010", "Providence Clinic", "Adams, Alice MD"},
                      {view.Text("lblFormStatus"), view.Text("lblSigningPhys"), view.Text("lblSigningPhysCert"), view.Text("lblDateSigned"), view.Text("lblSenderName"), view.Text("lblPCPName")})
         Assert.Matches("rbSelected.gif' border=0 /></td><td [^>]*id='tclCPR'><span class='selectedGreen' >Attempt", view.Html)
         Assert.Matches("rbSelected.gif' border=0 /></td><td [^>]*id='tclMedIntervention'><span class='selectedBlue' >Full Treatment", view.Html)
+        Assert.Contains(">Call daughter if BP &lt; 90<", view.Html)
         Assert.Contains("<option selected=""selected"" value=""" & latest & """>Unmatched (Signed: 3/1/2010)</option>", view.Html)
         Assert.Equal(String.Format("/apps/Forms/PolstFormView.aspx?rfid={0}&pid={1}", older, id),
                      view.PostBack("ddlPostForms", "", {"ddlPostForms", older.ToString()}).Location)

@@ -18,6 +18,10 @@ Public Class PolstFormTests
         Assert.Equal("1,6", _site.Scalar("SELECT group_concat(ROIId) FROM (SELECT ROIId FROM PolstFormROI WHERE PolstFormId = @p0 ORDER BY ROIId)", formId))
         Dim scanned = _site.Scalar("SELECT ScannedFormId FROM PolstForms WHERE PolstFormId = @p0", formId)
         Assert.DoesNotContain("<option value=""" & CLng(scanned) & """>", browser.Get("/Apps/Forms/PolstForm.aspx?pid=" & id).Html)
+
+        Dim backMissing = SavedFormId(SaveNewForm(browser, NewRegistrant(browser, UniqueName()), "chkBackPageIsMissing", "on", "rblFormSigned", Nothing,
+                                                  "ddlSignedRelationship", Nothing, "rblHCPFiller", Nothing, "ddlHCPTitle", Nothing, "rblPCPIsSigner", Nothing))
+        Assert.Equal(1L, _site.Scalar("SELECT count(*) FROM PolstForms WHERE PolstFormId = @p0 AND BackPageMissing AND NOT FilledOutByHCP AND NOT FormIsSigned AND PCPIsSignerId = -1", backMissing))
     End Sub
 
     <Fact>

@@ -86,9 +86,9 @@ Public Class RegistrantTests
         Dim formId = SavedFormId(SaveNewForm(browser, id))
         Assert.StartsWith("This user already has 1 pending POLST Form", lookUp(registryId, "02/01/2010").Text("lblMessageLower"))
         _site.Scalar("UPDATE PolstForms SET FormStatus = 2 WHERE PolstFormId = @p0", formId)
-        Assert.Equal("/Apps/Forms/PolstForm.aspx?pid=" & id, lookUp(registryId, "02/28/2010").Location)
-        Dim conflict = lookUp(registryId, "03/01/2010").Text("lblMessageLower")
-        Assert.Contains("Signed Date less than or equal", conflict)
+        Assert.Equal("/Apps/Forms/PolstForm.aspx?pid=" & id, lookUp(registryId, "03/02/2010").Location)
+        Dim conflict = lookUp(registryId, "02/28/2010").Text("lblMessageLower")
+        Assert.Contains("Signed Date greater than or equal", conflict)
         Assert.Contains("PolstFormView.aspx?rfid=" & formId, conflict)
     End Sub
 
