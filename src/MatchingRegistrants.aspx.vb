@@ -41,7 +41,7 @@ Public Class Apps_Forms_MatchingRegistrants
 
                 With objP
 
-                    .MiddleName = CType(IIf(txtMn.Text.Trim.Length = 0, String.Empty, txtMn.Text.Trim), String)
+                    .MiddleName = IIf(txtMn.Text.Trim.Length = 0, String.Empty, txtMn.Text.Trim)
 
                     Dim objDOB As Telerik.Web.UI.RadMaskedTextBox = DirectCast(PreviousPage.Master.FindControl("contentplaceholder1").FindControl("txtDOB"), Telerik.Web.UI.RadMaskedTextBox)
                     ' TextWithLiterals keeps the mask's slashes, so fields are read as month, day,

@@ -568,15 +568,14 @@ Partial Class Apps_Forms_POLSTForm
                 End If
 
 
-                Dim objPProv As New PolstFormProvider()
+                Dim objPFProvider As New PolstFormProvider()
 
-                If Not objPProv.ScannedFormIsAvailable(CInt(ddlScannedForm.SelectedValue), objPF.PolstFormId) Then
+                If Not objPFProvider.ScannedFormIsAvailable(CInt(ddlScannedForm.SelectedValue), objPF.PolstFormId) Then
                     lblMessage.Text = "ERROR: The Scanned Form is already assigned to another Record"
                     lblMessage.Visible = True
                     Exit Sub
                 End If
 
-                Dim objPFProvider As New PolstFormProvider
                 ' Rejects the save when the stored record no longer matches the copy loaded with
                 ' this participant. The user must cancel and reopen the form to pick up the other
                 ' user's changes.
@@ -617,7 +616,6 @@ Partial Class Apps_Forms_POLSTForm
                 ' Every save, new or edited, leaves the form in Unmatched status.
                 objPF.FormStatus = POLSTForm.Registry_Form_Status.Unmatched
                 objPF.FormStatusName = lblFormStatus.Text
-                objPF.ParticipantId = objPF.ParticipantId
 
                 ' Created and modified stamps are set here only for new forms.
                 If Not Mode = FormMode.Edit Then     ' is new
@@ -725,7 +723,7 @@ Partial Class Apps_Forms_POLSTForm
                 objUR.UpdatedBy = DirectCast(SessionVars.CurrentUser, AspnetUser).UserID
                 objUR.UpdateDate = DateTime.Now
                 objUR.UpdatedByName = DirectCast(SessionVars.CurrentUser, AspnetUser).Username
-                objUR.UpdateNotes = IIf(strChanges.Length > 0, strChanges.ToString, "Form Saved but no Changes detected.")
+                objUR.UpdateNotes = IIf(strChanges.Length > 0, strChanges, "Form Saved but no Changes detected.")
 
                 'Clear the cache when updating or adding a polst form so the 
                 'list of Proposed Senders/Signing Phys remains up to date

@@ -231,7 +231,6 @@ Partial Class Apps_Forms_PolstFormView
                 Dim imgSelect As String = "<img src='../../images/rbSelected.gif' border=0 />"
                 Dim imgDisabled As String = "<img src='../../images/rbEmpty.gif' border=0 />"
                 Dim sbHTML As New StringBuilder
-                Dim p As New PolstFormProvider
 
                 Dim strClassName As String = String.Empty
                 Dim strTDID As String = String.Empty
@@ -244,7 +243,7 @@ Partial Class Apps_Forms_PolstFormView
                 For Each dr In dt.Rows
                     sbHTML.Append("<tr><td>" & IIf(dr("medinterventionid") = _objPF.MedinterventionId, imgSelect, imgDisabled) & "</td>")
                     strClassName = IIf(dr("medinterventionid") = _objPF.MedinterventionId, _
-                                       p.GetDefaultClass(dr("medinterventionid")), String.Empty)
+                                       pfp.GetDefaultClass(dr("medinterventionid")), String.Empty)
                     strTDID = IIf(dr("medinterventionid") = _objPF.MedinterventionId, "tclMedIntervention", _
                                   String.Empty)
                     sbHTML.Append("<td style='padding-right: 5px' id='" & strTDID & "'><span class='" & strClassName & "' >" & dr("medintervention") & "</span></td></tr>")
@@ -261,7 +260,7 @@ Partial Class Apps_Forms_PolstFormView
                 sbHTML.Append("<Table><tr>")
                 For Each dr In dt.Rows
                     sbHTML.Append("<td>" & IIf(dr("cprid") = _objPF.CPRId, imgSelect, imgDisabled) & "</td>")
-                    strClassName = IIf(dr("cprid") = _objPF.CPRId, p.GetCPRSelectedClass(dr("cprid")), _
+                    strClassName = IIf(dr("cprid") = _objPF.CPRId, pfp.GetCPRSelectedClass(dr("cprid")), _
                                        String.Empty)
                     strTDID = IIf(dr("cprid") = _objPF.CPRId, "tclCPR", String.Empty)
                     sbHTML.Append("<td style='padding-right: 5px' id='" & strTDID & "'><span class='" & strClassName & "' >" & dr("cpr") & "</span></td>")
@@ -278,7 +277,7 @@ Partial Class Apps_Forms_PolstFormView
 
                 For Each dr In dt.Rows
                     sbHTML.Append("<tr><td>" & IIf(dr("antibioticid") = _objPF.AntibioticId, imgSelect, imgDisabled) & "</td>")
-                    strClassName = IIf(dr("antibioticid") = _objPF.AntibioticId, p.GetDefaultClass(dr("antibioticid")), String.Empty)
+                    strClassName = IIf(dr("antibioticid") = _objPF.AntibioticId, pfp.GetDefaultClass(dr("antibioticid")), String.Empty)
                     strTDID = IIf(dr("antibioticid") = _objPF.AntibioticId, "tclAntibiotics", String.Empty)
                     sbHTML.Append("<td style='padding-right: 5px' id='" & strTDID & "'><span class='" & strClassName & "' >" & dr("antibiotic") & "</span></td></tr>")
                 Next
@@ -295,7 +294,7 @@ Partial Class Apps_Forms_PolstFormView
 
                 For Each dr In dt.Rows
                     sbHTML.Append("<tr><td>" & IIf(dr("aanutritionid") = _objPF.AANId, imgSelect, imgDisabled) & "</td>")
-                    strClassName = IIf(dr("aanutritionid") = _objPF.AANId, p.GetDefaultClass(dr("aanutritionid")), _
+                    strClassName = IIf(dr("aanutritionid") = _objPF.AANId, pfp.GetDefaultClass(dr("aanutritionid")), _
                                        String.Empty)
                     strTDID = IIf(dr("aanutritionid") = _objPF.AANId, "tclAANutrition", String.Empty)
                     sbHTML.Append("<td style='padding-right: 5px' id='" & strTDID & "'><span class='" & strClassName & "' >" & dr("aanutrition") & "</span></td></tr>")
