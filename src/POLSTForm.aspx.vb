@@ -986,7 +986,7 @@ Partial Class Apps_Forms_POLSTForm
         End If
     End Sub
 
-    Protected Sub CheckBox1_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles chkNoSender.CheckedChanged
+    Protected Sub chkNoSender_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles chkNoSender.CheckedChanged
         ' disable the Sender name and address
         SetLicenseExpireDateState()
 
